@@ -5,10 +5,10 @@ Imports System.Runtime.InteropServices
 Module modINI関係
 
     ''' <summary>
-    ''' CharSet.Auto selects the Unicode API, so Japanese section names, values and paths are kept
-    ''' as written.
+    ''' CharSet.Unicode selects the Unicode API, so Japanese section names, values and paths are
+    ''' kept as written.
     ''' </summary>
-    <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString", CharSet:=CharSet.Auto, SetLastError:=True)> _
+    <DllImport("kernel32.dll", EntryPoint:="WritePrivateProfileString", CharSet:=CharSet.Unicode, SetLastError:=True)> _
     Public Function WritePrivateProfileString( _
     ByVal lpAppName As String, _
     ByVal lpKeyName As String, _
@@ -16,7 +16,7 @@ Module modINI関係
     ByVal lpFileName As String) As Boolean
     End Function
 
-    <DllImport("kernel32.dll", EntryPoint:="GetPrivateProfileString", CharSet:=CharSet.Auto, SetLastError:=True)> _
+    <DllImport("kernel32.dll", EntryPoint:="GetPrivateProfileString", CharSet:=CharSet.Unicode, SetLastError:=True)> _
     Public Function GetPrivateProfileString( _
     ByVal lpAppName As String, _
     ByVal lpKeyName As String, _

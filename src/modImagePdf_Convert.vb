@@ -139,6 +139,14 @@ Module modImagePdf_Convert
     Public PDF_Output_Version_Flg As Byte = 2
     Public PDF_Image_Max_Size As Integer = 480
     Public PDF_Image_Max_Size_Flg As Byte = 0
+    ' 0 keeps the pages in the order given; any other value sorts them by file name.
+    Public Output_Sort_Flg As Byte = 0
+
+    Public Sub Convert_Image_FilePath_List_Sort_Sub()
+        If Output_Sort_Flg <> 0 Then
+            Array.Sort(Convert_Image_FilePath_List, Function(a As String, b As String) String.Compare(Path.GetFileName(a), Path.GetFileName(b)))
+        End If
+    End Sub
 
     Public Sub Convert_Image_to_PDF()
 

@@ -75,6 +75,13 @@ Module modZipImagePdf_Convert
     End Sub
     Public objOutput As Object = Nothing
     '
+    ' 取り出す画像を、名前順に並べ替え
+    Public Sub copy_fileObject_Sort_Sub()
+        Dim items As Object() = copy_fileObject.ToArray()
+        Array.Sort(items, Function(a As Object, b As Object) String.Compare(a.Name, b.Name))
+        copy_fileObject = New System.Collections.ArrayList(items)
+    End Sub
+    '
     'ZipFileを、テンポラリフォルダへ「解凍」
     Public Function ExtractZip_Image(ByVal ZipFile As String) As Boolean
         Try
@@ -133,7 +140,7 @@ Module modZipImagePdf_Convert
     '
     Public Sub Convert_Zip_Image_to_PDF()
         ' Only the first path in the list is treated as the ZIP file.
-        If ExtractZip_Image(Convert_Image_FilePath_List.Item(0)) = False Then
+        If ExtractZip_Image(Convert_Image_FilePath_List(0)) = False Then
             '
             Convert_Image_to_PDF_ret = -99
             '
