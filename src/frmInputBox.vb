@@ -1,19 +1,14 @@
 Public Class frmInputBox
 
     ''' <summary>
-    ''' The texts of the current InputBox_Show call are shown each time the form loads.
+    ''' A modal form is hidden, not disposed, when it closes, so the texts of the current
+    ''' InputBox_Show call are put in each time it is shown.
     ''' </summary>
-    Private Sub frmInputBox_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmInputBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Not Me.Visible Then Exit Sub
         Me.Text = InputBox_title
         Label1.Text = InputBox_text
         TextBox1.Text = InputBox_default_str
-    End Sub
-
-    ''' <summary>
-    ''' Disposed on close, so the next InputBox_Show gets a new form that loads again.
-    ''' </summary>
-    Private Sub frmInputBox_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        Me.Dispose()
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click

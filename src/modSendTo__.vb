@@ -28,8 +28,7 @@ Btn_Enable:
             Exit Sub
 Make:
             Try
-                Dim shtype As Type = Type.GetTypeFromProgID("WScript.Shell")
-                Dim wshShell As Object = Activator.CreateInstance(shtype)
+                Dim wshShell As Object = CreateObject("WScript.Shell")
                 Dim Shortcut As Object = wshShell.CreateShortcut(sendto_Path_buf)
                 ' CreateShortcut opens an existing .lnk or starts a new one in memory; Save writes
                 ' only when the target differs or creation is forced.
@@ -39,7 +38,6 @@ Make:
                 End If
                 Shortcut = Nothing
                 wshShell = Nothing
-                shtype = Nothing
                 '
                 .Button9.Text = "「送る」から、このソフトのショートカットを削除する。"
                 .Button9.BackColor = Color.MistyRose

@@ -87,8 +87,7 @@ Module modZipImagePdf_Convert
         Try
             copy_fileObject.Clear()
             '
-            Dim objType As Type = Type.GetTypeFromProgID("Shell.Application")
-            Dim objApp As Object = Activator.CreateInstance(objType)
+            Dim objApp As Object = CreateObject("Shell.Application")
             ' NameSpace on a ZIP path lets Shell.Application browse the archive as a folder; the
             ' items are only copied out later by CopyHere.
             Dim objDir As Object = objApp.NameSpace(ZipFile.ToString)
@@ -117,7 +116,6 @@ Module modZipImagePdf_Convert
                     End Select
                 End If
             Next
-            objType = Nothing
             objApp = Nothing
             objDir = Nothing
             ' 

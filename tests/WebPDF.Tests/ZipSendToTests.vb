@@ -1,0 +1,45 @@
+Public Class ZipSendToTests
+
+    <Fact>
+    Public Sub Zip_Of_Images_Becomes_A_Page_Per_Image_And_Its_Temp_Copies_Go()
+        Dim dir As String = New_Temp_Dir()
+        Dim zip_Path As String = Path.Combine(dir, "pics.zip")
+        Using zip As New Compression.ZipArchive(File.Create(zip_Path), Compression.ZipArchiveMode.Create)
+            For Each item As String In {"WebPDF_zip_1.png", "sub/WebPDF_zip_2.jpg", "WebPDF_zip_3.gif", "notes.txt"}
+                Using s As Stream = zip.CreateEntry(item).Open()
+                    Using bmp As New Bitmap(40, 30)
+                        bmp.Save(s, If(item.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
+                    End Using
+                End Using
+            Next
+        End Using
+        Output_Sort_Flg = 0
+        Output_Overwrite_Save_Flg = 1
+        Output_pdf_Path = Path.Combine(dir, "pics.pdf")
+        Convert_Image_FilePath_List = {zip_Path}
+        Convert_Zip_Image_to_PDF()
+
+        Assert.Equal(3, Convert_Image_to_PDF_ret)
+        Assert.Equal(3, Pdf_Pages(Output_pdf_Path).Length)
+        Dim temp_Copy As String = Path.Combine(Temp_Folder_Path, "WebPDF_zip_2.jpg")
+        Assert.True(File.Exists(temp_Copy))
+        Temp_Image_Delete_For_PDF()
+        Assert.False(File.Exists(temp_Copy))
+    End Sub
+
+    <Fact>
+    Public Sub Send_To_Shortcut_Is_Made_And_Deleted_And_The_Button_Follows()
+        Dim link As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.SendTo), "WebPDF.lnk")
+        Dim button As Button = My.Forms.frmMain.Button9
+
+        SendTo_Check(1)
+        Assert.True(File.Exists(link))
+        Assert.Equal(GetType(frmMain).Assembly.Location, File.ReadAllText(link))
+        Assert.Contains("削除", button.Text)
+
+        SendTo_Check(2)
+        Assert.False(File.Exists(link))
+        Assert.Contains("作成", button.Text)
+        Assert.True(button.Enabled)
+    End Sub
+End Class
