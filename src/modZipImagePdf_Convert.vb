@@ -77,9 +77,7 @@ Module modZipImagePdf_Convert
     '
     ' 取り出す画像を、名前順に並べ替え
     Public Sub copy_fileObject_Sort_Sub()
-        Dim items As Object() = copy_fileObject.ToArray()
-        Array.Sort(items, Function(a As Object, b As Object) String.Compare(a.Name, b.Name))
-        copy_fileObject = New System.Collections.ArrayList(items)
+        copy_fileObject.Sort(Comparer(Of Object).Create(Function(a As Object, b As Object) String.Compare(a.Name, b.Name)))
     End Sub
     '
     'ZipFileを、テンポラリフォルダへ「解凍」

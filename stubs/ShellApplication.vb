@@ -39,7 +39,6 @@ Public Class ShellFolder
     ''' </summary>
     Public Function Items() As Object
         Dim list As New List(Of ShellFolderItem)
-        Dim folders As New List(Of String)
         Using zip As ZipArchive = ZipFile.OpenRead(zip_Path)
             For Each entry As ZipArchiveEntry In zip.Entries
                 Dim name As String = entry.FullName.Replace("\", "/")
@@ -48,9 +47,11 @@ Public Class ShellFolder
                 Dim slash As Integer = rest.IndexOf("/"c)
                 If slash < 0 Then
                     list.Add(New ShellFolderItem(Path.Combine(folder_Path, rest), rest, False, zip_Path, entry.FullName))
-                ElseIf Not folders.Contains(rest.Substring(0, slash)) Then
-                    folders.Add(rest.Substring(0, slash))
-                    list.Add(New ShellFolderItem(Path.Combine(folder_Path, rest.Substring(0, slash)), rest.Substring(0, slash), True, zip_Path, Nothing))
+                Else
+                    Dim folder As String = rest.Substring(0, slash)
+                    If Not list.Exists(Function(item) item.IsFolder AndAlso item.Name = folder) Then
+                        list.Add(New ShellFolderItem(Path.Combine(folder_Path, folder), folder, True, zip_Path, Nothing))
+                    End If
                 End If
             Next
         End Using

@@ -17,6 +17,23 @@ Module Helpers
     End Function
 
     ''' <summary>
+    ''' A ZIP file with an image of the given width, 10 pixels high, under each name; a .jpg name
+    ''' gets a JPEG, any other a PNG.
+    ''' </summary>
+    Public Function Make_Zip(ByVal zip_Path As String, ByVal ParamArray entries As (Name As String, Width As Integer)()) As String
+        Using zip As New Compression.ZipArchive(File.Create(zip_Path), Compression.ZipArchiveMode.Create)
+            For Each entry In entries
+                Using s As Stream = zip.CreateEntry(entry.Name).Open()
+                    Using bmp As New Bitmap(entry.Width, 10)
+                        bmp.Save(s, If(entry.Name.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
+                    End Using
+                End Using
+            Next
+        End Using
+        Return zip_Path
+    End Function
+
+    ''' <summary>
     ''' Page count and the images' sizes, in page order, as "WxH".
     ''' </summary>
     Public Function Pdf_Pages(ByVal pdf_Path As String) As String()

@@ -32,17 +32,7 @@ Public Class ImagePdfTests
         Assert.Equal({"10x10", "20x10"}, Convert_Files(b, a))
 
         ' In a ZIP file the items are sorted by Name, also those one folder down.
-        Dim zip_Path As String = Path.Combine(dir, "s.zip")
-        Using zip As New Compression.ZipArchive(File.Create(zip_Path), Compression.ZipArchiveMode.Create)
-            For Each item As String In {"WebPDF_sort_c.png", "sub/WebPDF_sort_a.png", "WebPDF_sort_b.png"}
-                Using s As Stream = zip.CreateEntry(item).Open()
-                    Using bmp As New Bitmap(If(item.Contains("_a"), 10, If(item.Contains("_b"), 20, 30)), 10)
-                        bmp.Save(s, Imaging.ImageFormat.Png)
-                    End Using
-                End Using
-            Next
-        End Using
-        Convert_Image_FilePath_List = {zip_Path}
+        Convert_Image_FilePath_List = {Make_Zip(Path.Combine(dir, "s.zip"), ("WebPDF_sort_c.png", 30), ("sub/WebPDF_sort_a.png", 10), ("WebPDF_sort_b.png", 20))}
         Convert_Zip_Image_to_PDF()
         Temp_Image_Delete_For_PDF()
         Assert.Equal({"10x10", "20x10", "30x10"}, Pdf_Pages(Output_pdf_Path))

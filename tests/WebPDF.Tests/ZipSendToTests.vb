@@ -3,16 +3,7 @@ Public Class ZipSendToTests
     <Fact>
     Public Sub Zip_Of_Images_Becomes_A_Page_Per_Image_And_Its_Temp_Copies_Go()
         Dim dir As String = New_Temp_Dir()
-        Dim zip_Path As String = Path.Combine(dir, "pics.zip")
-        Using zip As New Compression.ZipArchive(File.Create(zip_Path), Compression.ZipArchiveMode.Create)
-            For Each item As String In {"WebPDF_zip_1.png", "sub/WebPDF_zip_2.jpg", "WebPDF_zip_3.gif", "notes.txt"}
-                Using s As Stream = zip.CreateEntry(item).Open()
-                    Using bmp As New Bitmap(40, 30)
-                        bmp.Save(s, If(item.EndsWith(".jpg"), Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Png))
-                    End Using
-                End Using
-            Next
-        End Using
+        Dim zip_Path As String = Make_Zip(Path.Combine(dir, "pics.zip"), ("WebPDF_zip_1.png", 40), ("sub/WebPDF_zip_2.jpg", 40), ("WebPDF_zip_3.gif", 40), ("notes.txt", 40))
         Output_Sort_Flg = 0
         Output_Overwrite_Save_Flg = 1
         Output_pdf_Path = Path.Combine(dir, "pics.pdf")
