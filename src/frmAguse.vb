@@ -171,6 +171,7 @@ Public Class frmAguse
         WebBrowser1.Dock = DockStyle.None
         Application.DoEvents()
         Dim error_flg As Boolean = False
+        Dim bmp As Bitmap = Nothing
         Try
             Convert_Image_to_PDF_State_str = "ページの表示サイズを、" & Environment.NewLine & "取得中...."
 
@@ -253,7 +254,7 @@ Public Class frmAguse
             ' the remaining steps.
             If Capture_Cancel_Flg = 0 Then
                 Convert_Image_to_PDF_State_str = "ページのサイズの、" & Environment.NewLine & "Bitmap生成中...."
-                Dim bmp As New Bitmap(WebBrowser1.Width, WebBrowser1.Height)
+                bmp = New Bitmap(WebBrowser1.Width, WebBrowser1.Height)
                 If Capture_Cancel_Flg = 0 Then
                     Using g As Graphics = Graphics.FromImage(bmp)
                         Convert_Image_to_PDF_State_str = "ページ画像の、" & Environment.NewLine & "ハンドル取得中...."
@@ -356,6 +357,9 @@ Public Class frmAguse
         Catch ex As Exception
             MessageBox.Show("Webページ画像保存エラーです。" & vbCrLf_str & ex.Message, "画像保存エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             error_flg = True
+            ' The bitmap and the progress dialog that the steps above release are released here too.
+            If bmp IsNot Nothing Then bmp.Dispose()
+            If frmCancel.IsDisposed = False Then frmCancel.Close()
         End Try
 
         If Capture_Cancel_Flg <> 0 Then

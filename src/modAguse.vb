@@ -79,13 +79,14 @@ Module modAguse
                 Dim Cm_Rect As Drawing.Rectangle
                 Dim Cm_Gip As Drawing.Graphics
                 Dim re_ct0 As Drawing.Rectangle
-                ' Integer division counts whole pages, and the loop runs one more time for the
-                ' rest. For example, height 4000 with 1448 gives 2, so slices 0 to 2.
-                For Int_DevDD = 0 To (ph.Height \ Image_Max_Height_Size)
-                    Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" & System.Environment.NewLine & "分割中。" & Int_DevDD.ToString & "/" & (ph.Height \ Image_Max_Height_Size).ToString
-                    Cm_Rect = New Drawing.Rectangle(1, Int_DevDD * Image_Max_Height_Size + 1, ph.Width, If(((Int_DevDD + 1) * Image_Max_Height_Size) < ph.Height, (Int_DevDD + 1) * Image_Max_Height_Size, ph.Height))
+                ' Integer division of the height less one gives the last slice's index. For example,
+                ' height 4000 with 1448 gives 2, so slices 0 to 2, and height 2896 gives slices 0
+                ' and 1, with no empty slice after them.
+                For Int_DevDD = 0 To ((ph.Height - 1) \ Image_Max_Height_Size)
+                    Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" & System.Environment.NewLine & "分割中。" & Int_DevDD.ToString & "/" & ((ph.Height - 1) \ Image_Max_Height_Size).ToString
+                    Cm_Rect = Drawing.Rectangle.FromLTRB(0, Int_DevDD * Image_Max_Height_Size, ph.Width, If(((Int_DevDD + 1) * Image_Max_Height_Size) < ph.Height, (Int_DevDD + 1) * Image_Max_Height_Size, ph.Height))
 
-                    A_c_Bitmap = New Drawing.Bitmap(Cm_Rect.Width - Cm_Rect.X, Cm_Rect.Height - Cm_Rect.Y)
+                    A_c_Bitmap = New Drawing.Bitmap(Cm_Rect.Width, Cm_Rect.Height)
 
                     Cm_Gip = Drawing.Graphics.FromImage(A_c_Bitmap)
                     Try
@@ -97,6 +98,7 @@ Module modAguse
                         End If
                     End Try
                     Convert_Image_List.Add(New Drawing.Bitmap(A_c_Bitmap))
+                    A_c_Bitmap.Dispose()
                     ' Cancel is checked after each slice, so a long image can be stopped partway
                     ' through.
                     If Capture_Cancel_Flg <> 0 Then
@@ -109,7 +111,10 @@ Module modAguse
                 ph.Dispose()
             End If
         Catch ex As Exception
-
+            ' A failure while cutting or adding the pages makes no PDF from the pages so far.
+            Convert_Image_to_PDF_ret = -1
+            PDF_File_Making_Abort_Sub(False)
+            Exit Sub
         End Try
         Convert_Image_to_PDF_State_str = "Loading Image..."
         ' DoEvents lets pending window messages run before the PDF is built.

@@ -152,8 +152,8 @@ Module modImagePdf_Convert
 
         '仮にIamge_FilePat_List.Lengthが0なら、中断 2012/12/03
         If Convert_Image_FilePath_List.Length <= 0 Then
-            ' Result codes: -99 means nothing to convert, -1 means cancelled or a failed write,
-            ' and a positive value is the page count.
+            ' Result codes: -99 means nothing to convert, -1 means cancelled or failed (a failed
+            ' write, or a failed cut of a web page), and a positive value is the page count.
             Convert_Image_to_PDF_ret = -99
             Exit Sub
         End If
@@ -196,6 +196,7 @@ Module modImagePdf_Convert
 
                                             If g IsNot Nothing Then g.Dispose()
 
+                                            img.Dispose()
                                             img = bmpSmall.Clone
                                             bmpSmall.Dispose()
                                         End Using
@@ -203,6 +204,7 @@ Module modImagePdf_Convert
                                 Catch _ex As Exception
                                     ' Any scaling failure replaces the page with the placeholder
                                     ' image instead of dropping it.
+                                    img.Dispose()
                                     img = My.Resources.Cannot_Read_Image
                                 End Try
                             End If
@@ -217,11 +219,10 @@ Module modImagePdf_Convert
             Convert_Image_to_PDF_State_str = "Loading Image..." & vbCrLf_str &
                                             Path.GetFileName(_fpath)
 
-            ' Loading stops when the form is closed. Otherwise DoEvents keeps the UI responsive
-            ' between files.
+            ' Loading stops when the form is closed, and the images loaded so far are disposed.
+            ' Otherwise DoEvents keeps the UI responsive between files.
             If frmPDFConvert.IsDisposed Then
-                Convert_Image_List = New ArrayList
-                Convert_Image_FilePath_List = Nothing
+                PDF_Files_Dispose_Sub()
                 Exit Sub
             Else
                 Application.DoEvents()
@@ -383,7 +384,7 @@ ReConvertProc:
                             img.Save(ms, ImageFormat.Jpeg)
                         End If
 
-                        image_byte = ms.GetBuffer
+                        image_byte = ms.ToArray
                         ms.Close()
                         If myEncoderParameters IsNot Nothing Then myEncoderParameters.Dispose()
                     End Using
@@ -422,11 +423,11 @@ ImgCannotReadLabel:
             ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(binary_PDF))
             ary_pdf_file.AddRange(pdf_3rd_obj_Start)
             binary_PDF = pdf_3rd_obj_MediaBoxSize
-            ' This scales pixels by 0.75 (72/96). A 640×480 image gives a 480×360 MediaBox. The
-            ' same factor is used in the content stream at 404, so the image fills the page
-            ' exactly.
-            binary_PDF = binary_PDF.Replace("WW", CType(img.Width * 0.75, Single).ToString)
-            binary_PDF = binary_PDF.Replace("HH", CType(img.Height * 0.75, Single).ToString)
+            ' This scales pixels by 0.75 (72/96). A 640×480 image gives a 480×360 MediaBox, and
+            ' 201×151 gives 150.75×113.25, with a dot in any culture. The same factor is used in
+            ' the content stream below, so the image fills the page exactly.
+            binary_PDF = binary_PDF.Replace("WW", CType(img.Width * 0.75, Single).ToString(Globalization.CultureInfo.InvariantCulture))
+            binary_PDF = binary_PDF.Replace("HH", CType(img.Height * 0.75, Single).ToString(Globalization.CultureInfo.InvariantCulture))
             ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(binary_PDF))
             ary_pdf_file.AddRange(pdf_3rd_obj_Resources)
             binary_PDF = pdf_3rd_obj_XObject
@@ -462,8 +463,8 @@ ImgCannotReadLabel:
             binary_PDF = pdf_obj_Name.Replace("CC", (image_obj_Num + 2).ToString)
             ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(binary_PDF))
             binary_PDF = pdf_5th_obj_ShowSize
-            binary_PDF = binary_PDF.Replace("WW", CType(img.Width * 0.75, Single).ToString)
-            binary_PDF = binary_PDF.Replace("HH", CType(img.Height * 0.75, Single).ToString)
+            binary_PDF = binary_PDF.Replace("WW", CType(img.Width * 0.75, Single).ToString(Globalization.CultureInfo.InvariantCulture))
+            binary_PDF = binary_PDF.Replace("HH", CType(img.Height * 0.75, Single).ToString(Globalization.CultureInfo.InvariantCulture))
             pdf_file_setsumei = Encoding.ASCII.GetBytes(binary_PDF)
             ' The /Length value is the byte count of the drawing operators.
             ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(pdf_5th_obj_Length.Replace("LLLLL", pdf_file_setsumei.Length)))

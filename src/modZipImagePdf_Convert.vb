@@ -27,8 +27,11 @@ Module modZipImagePdf_Convert
             copy_file = copy_fileObject(temp_imgfile_Page_No)
             ' &H41C is FOF_SILENT + FOF_RENAMEONCOLLISION + FOF_NOCONFIRMATION + FOF_NOERRDIALOG
             ' (4 + 8 + &H10 + &H400), so the shell copy shows no progress, prompt or error dialog.
+            Dim old_temp_files As String() = Directory.GetFiles(Temp_Folder_Path)
             objOutput.CopyHere(copy_file, &H41C)
-            temp_imgfile_path = Path.Combine(Temp_Folder_Path, copy_file.Name)
+            ' A renamed copy, or a display name without its extension, differs from copy_file.Name,
+            ' so the copy is the file that CopyHere added to the folder.
+            temp_imgfile_path = Directory.GetFiles(Temp_Folder_Path).Except(old_temp_files).FirstOrDefault
             ' The path is recorded before checking that the copy produced a file; the delete
             ' routine skips paths that do not exist.
             temp_imgfile_path_List.Add(temp_imgfile_path)                        '後で消す
@@ -162,10 +165,9 @@ Module modZipImagePdf_Convert
             Convert_Image_to_PDF_State_str = "Loading Image..." & vbCrLf_str & copy_fileObject(Item_No).Name
             '
             If frmPDFConvert.IsDisposed Then
-                ' If the progress form was closed, the images loaded so far are dropped and no PDF
+                ' If the progress form was closed, the images loaded so far are disposed and no PDF
                 ' is made.
-                Convert_Image_List = New System.Collections.ArrayList()
-                Convert_Image_FilePath_List = Nothing
+                PDF_Files_Dispose_Sub()
                 GoTo Clear_List
             End If
             System.Windows.Forms.Application.DoEvents()

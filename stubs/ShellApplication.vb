@@ -60,12 +60,19 @@ Public Class ShellFolder
 
     ''' <summary>
     ''' Writes the item's file into this folder under the item's Name, replacing a file of that
-    ''' name. The options, which only quiet the shell's dialogs, are not needed here.
+    ''' name; with FOF_RENAMEONCOLLISION (&amp;H8) in the options the copy gets a numbered name,
+    ''' "name (2).ext" and so on, instead. The other options only quiet the shell's dialogs.
     ''' </summary>
     Public Sub CopyHere(ByVal vItem As Object, Optional ByVal vOptions As Object = Nothing)
         Dim item As ShellFolderItem = CType(vItem, ShellFolderItem)
+        Dim target As String = Path.Combine(folder_Path, item.Name)
+        Dim n As Integer = 1
+        Do While (CInt(vOptions) And &H8) <> 0 AndAlso File.Exists(target)
+            n += 1
+            target = Path.Combine(folder_Path, Path.GetFileNameWithoutExtension(item.Name) & " (" & n & ")" & Path.GetExtension(item.Name))
+        Loop
         Using zip As ZipArchive = ZipFile.OpenRead(item.Zip_Path)
-            zip.GetEntry(item.Entry_Name).ExtractToFile(Path.Combine(folder_Path, item.Name), True)
+            zip.GetEntry(item.Entry_Name).ExtractToFile(target, True)
         End Using
     End Sub
 End Class

@@ -17,11 +17,22 @@ Public Class ImagePdfTests
 
     <Fact>
     Public Sub Images_Of_Several_Formats_Become_One_Page_Each_In_The_Order_Given()
-        Dim pages As String() = Convert_Files(Make_Image(Path.Combine(dir, "b.png"), 200, 150, Imaging.ImageFormat.Png),
-                                              Make_Image(Path.Combine(dir, "c.jpg"), 300, 200, Imaging.ImageFormat.Jpeg),
-                                              Make_Image(Path.Combine(dir, "a.gif"), 150, 250, Imaging.ImageFormat.Gif))
+        ' A culture with a decimal comma still writes the page size 150×112.5 with a dot.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Dim pages As String()
+        Try
+            pages = Convert_Files(Make_Image(Path.Combine(dir, "b.png"), 200, 150, Imaging.ImageFormat.Png),
+                                  Make_Image(Path.Combine(dir, "c.jpg"), 300, 200, Imaging.ImageFormat.Jpeg),
+                                  Make_Image(Path.Combine(dir, "a.gif"), 150, 250, Imaging.ImageFormat.Gif))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
         Assert.Equal(3, Convert_Image_to_PDF_ret)
         Assert.Equal({"200x150", "300x200", "150x250"}, pages)
+        Dim pdf As String = File.ReadAllText(Output_pdf_Path, Text.Encoding.ASCII)
+        Assert.Contains("/MediaBox  [ 0 0 150 112.5 ]", pdf)
+        Assert.Contains("q 150 0 0 112.5 0 0 cm /Im0 Do Q", pdf)
     End Sub
 
     <Fact>
