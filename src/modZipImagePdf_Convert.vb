@@ -25,10 +25,10 @@ Module modZipImagePdf_Convert
         Dim copy_file As Object = Nothing
         Try
             copy_file = copy_fileObject(temp_imgfile_Page_No)
-            ' &H41C is FOF_SILENT + FOF_RENAMEONCOLLISION + FOF_NOCONFIRMATION + FOF_NOERRDIALOG
-            ' (4 + 8 + &H10 + &H400), so the shell copy shows no progress, prompt or error dialog.
+            ' The shell copy shows no progress, prompt or error dialog, and a name already in the
+            ' folder gets a new one.
             Dim old_temp_files As String() = Directory.GetFiles(Temp_Folder_Path)
-            objOutput.CopyHere(copy_file, &H41C)
+            objOutput.CopyHere(copy_file, FOF_SILENT Or FOF_RENAMEONCOLLISION Or FOF_NOCONFIRMATION Or FOF_NOERRDIALOG)
             ' A renamed copy, or a display name without its extension, differs from copy_file.Name,
             ' so the copy is the file that CopyHere added to the folder.
             temp_imgfile_path = Directory.GetFiles(Temp_Folder_Path).Except(old_temp_files).FirstOrDefault
@@ -91,16 +91,16 @@ Module modZipImagePdf_Convert
             Dim objApp As Object = CreateObject("Shell.Application")
             ' NameSpace on a ZIP path lets Shell.Application browse the archive as a folder; the
             ' items are only copied out later by CopyHere.
-            Dim objDir As Object = objApp.NameSpace(ZipFile.ToString)
-            objOutput = objApp.NameSpace(Temp_Folder_Path.ToString)
+            Dim objDir As Object = objApp.NameSpace(ZipFile)
+            objOutput = objApp.NameSpace(Temp_Folder_Path)
             '
             For Each objItem As Object In objDir.Items
                 Dim str_item_path As String = objItem.Path
                 ' Only one folder level is searched; images in deeper subfolders are not
                 ' collected.
                 If objItem.IsFolder Then
-                    Dim objOutput_sub As Object = objApp.NameSpace(str_item_path.ToString)
-                    For Each objItem_sub As Object In objOutput_sub.Items
+                    Dim objDir_sub As Object = objApp.NameSpace(str_item_path)
+                    For Each objItem_sub As Object In objDir_sub.Items
                         ' The extension is lowercased so ".JPG" and ".jpg" both match.
                         Select Case Path.GetExtension(objItem_sub.Path.ToString).ToLower
                             Case ".jpg", ".jpeg", ".bmp", ".gif", ".png"
@@ -108,7 +108,7 @@ Module modZipImagePdf_Convert
                                 copy_fileObject.Add(objItem_sub)
                         End Select
                     Next
-                    objOutput_sub = Nothing
+                    objDir_sub = Nothing
                 Else
                     ' 画像だった場合
                     Select Case Path.GetExtension(objItem.Path.ToString).ToLower
