@@ -66,49 +66,47 @@ Module modAguse
         Convert_Image_to_PDF_State_str = "JPEG画像をPDFに、" & System.Environment.NewLine & "変換準備中...."
 
         Try
-            Dim ph As System.Drawing.Image = Moto_Image
             ' The slice height keeps the A4 ratio of 297 by 210 at the image's width. For example,
             ' width 1024 gives 1448.2, stored as 1448.
-            Image_Max_Height_Size = (ph.Width * 297 / 210)
+            Image_Max_Height_Size = (Moto_Image.Width * 297 / 210)
             ' An image no taller than one page is added whole, without cutting.
-            If ph.Height <= Image_Max_Height_Size Then
-                Convert_Image_List.Add(ph)
+            If Moto_Image.Height <= Image_Max_Height_Size Then
+                Convert_Image_List.Add(Moto_Image)
             Else
-                Dim A_c_Bitmap As Drawing.Bitmap
-                Dim Int_DevDD As Integer
-                Dim Cm_Rect As Drawing.Rectangle
-                Dim Cm_Gip As Drawing.Graphics
-                Dim re_ct0 As Drawing.Rectangle
+                Dim slice_Bitmap As Drawing.Bitmap
+                Dim slice_No As Integer
+                Dim slice_Rect As Drawing.Rectangle
+                Dim slice_Graphics As Drawing.Graphics
+                Dim draw_Rect As Drawing.Rectangle
                 ' Integer division of the height less one gives the last slice's index. For example,
                 ' height 4000 with 1448 gives 2, so slices 0 to 2, and height 2896 gives slices 0
                 ' and 1, with no empty slice after them.
-                For Int_DevDD = 0 To ((ph.Height - 1) \ Image_Max_Height_Size)
-                    Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" & System.Environment.NewLine & "分割中。" & Int_DevDD.ToString & "/" & ((ph.Height - 1) \ Image_Max_Height_Size).ToString
-                    Cm_Rect = Drawing.Rectangle.FromLTRB(0, Int_DevDD * Image_Max_Height_Size, ph.Width, If(((Int_DevDD + 1) * Image_Max_Height_Size) < ph.Height, (Int_DevDD + 1) * Image_Max_Height_Size, ph.Height))
+                For slice_No = 0 To ((Moto_Image.Height - 1) \ Image_Max_Height_Size)
+                    Convert_Image_to_PDF_State_str = "JPEG画像をPDFページに、" & System.Environment.NewLine & "分割中。" & slice_No.ToString & "/" & ((Moto_Image.Height - 1) \ Image_Max_Height_Size).ToString
+                    slice_Rect = Drawing.Rectangle.FromLTRB(0, slice_No * Image_Max_Height_Size, Moto_Image.Width, If(((slice_No + 1) * Image_Max_Height_Size) < Moto_Image.Height, (slice_No + 1) * Image_Max_Height_Size, Moto_Image.Height))
 
-                    A_c_Bitmap = New Drawing.Bitmap(Cm_Rect.Width, Cm_Rect.Height)
+                    slice_Bitmap = New Drawing.Bitmap(slice_Rect.Width, slice_Rect.Height)
 
-                    Cm_Gip = Drawing.Graphics.FromImage(A_c_Bitmap)
+                    slice_Graphics = Drawing.Graphics.FromImage(slice_Bitmap)
                     Try
-                        re_ct0 = New Drawing.Rectangle(0, 0, Cm_Rect.Width, Cm_Rect.Height)
-                        Cm_Gip.DrawImage(ph, re_ct0, Cm_Rect, Drawing.GraphicsUnit.Pixel)
+                        draw_Rect = New Drawing.Rectangle(0, 0, slice_Rect.Width, slice_Rect.Height)
+                        slice_Graphics.DrawImage(Moto_Image, draw_Rect, slice_Rect, Drawing.GraphicsUnit.Pixel)
                     Finally
-                        If Not Cm_Gip Is Nothing Then
-                            Cm_Gip.Dispose()
+                        If Not slice_Graphics Is Nothing Then
+                            slice_Graphics.Dispose()
                         End If
                     End Try
-                    Convert_Image_List.Add(New Drawing.Bitmap(A_c_Bitmap))
-                    A_c_Bitmap.Dispose()
+                    Convert_Image_List.Add(slice_Bitmap)
                     ' Cancel is checked after each slice, so a long image can be stopped partway
                     ' through.
                     If Capture_Cancel_Flg <> 0 Then
                         Convert_Image_to_PDF_ret = -99
-                        ph.Dispose()
+                        Moto_Image.Dispose()
                         PDF_File_Making_Abort_Sub(False)
                         Exit Sub
                     End If
-                Next Int_DevDD
-                ph.Dispose()
+                Next slice_No
+                Moto_Image.Dispose()
             End If
         Catch ex As Exception
             ' A failure while cutting or adding the pages makes no PDF from the pages so far.
