@@ -19,7 +19,7 @@ Module modImagePdf_Convert
     ''' <summary>
     ''' Templates are filled with String.Replace. A placeholder token must not appear anywhere else
     ''' in the same template. The trailing space separates entries in the Kids list and is trimmed
-    ''' at 377 for /Contents.
+    ''' for /Contents.
     ''' </summary>
     Private ReadOnly pdf_indicate_obj As String = "NO 0 R "
     Private ReadOnly pdf_obj_Name As String = "CC 0 obj"
@@ -237,7 +237,7 @@ Module modImagePdf_Convert
         Dim nextobj_head As Integer
         Dim pdf_obj_str As String
         Dim obj_pos As Long
-        Dim som_Lng As Integer
+        Dim byte_head_No As Integer
         Dim xref_str As String
 
         Try
@@ -501,10 +501,10 @@ HikariDisp:
         ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(pdf_xref_objCount.Replace("MM", (ary_pdf_byte_head.Count + 1).ToString)))
         ary_pdf_file.AddRange(pdf_xref_ZERO)
 
-        For som_Lng = 0 To ary_pdf_byte_head.Count - 1
+        For byte_head_No = 0 To ary_pdf_byte_head.Count - 1
             xref_str = pdf_xref_objStartPos
             ' Offsets are zero-padded to ten digits so every xref entry keeps a fixed width.
-            xref_str = xref_str.Replace("QQQQQQQQQQ", CLng(ary_pdf_byte_head(som_Lng)).ToString("0000000000"))
+            xref_str = xref_str.Replace("QQQQQQQQQQ", CLng(ary_pdf_byte_head(byte_head_No)).ToString("0000000000"))
             ary_pdf_file.AddRange(Encoding.ASCII.GetBytes(xref_str))
         Next
 
