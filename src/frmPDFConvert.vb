@@ -1,7 +1,7 @@
 Public Class frmPDFConvert
     Dim Abort_Flg As Boolean = False
 
-    Private Sub Form1_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmPDFConvert_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Me.Dispose()
         Me.DestroyHandle()
     End Sub
@@ -33,7 +33,7 @@ Public Class frmPDFConvert
 
     '2014/10/1 ホームページなどをそのままPDFに変換する
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPDFConvert_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Text = Application.ProductName & " " & My.Application.Info.Version.ToString
         Icon = My.Resources._2012_10_30_05_convert
         Abort_Flg = False
