@@ -201,10 +201,8 @@ Public Class frmAguse
                 Dim max_height_int As Integer = -1
 
                 Dim scroll_int As Integer
-                Dim work_str As String
                 For Each element As HtmlElement In WebBrowser1.Document.All
                     Try
-                        work_str = element.TagName
                         scroll_int = element.ScrollRectangle.Width
                         If scroll_int > max_width_int AndAlso scroll_int > 0 AndAlso scroll_int <= 5000 Then
                             max_width_int = scroll_int
