@@ -32,9 +32,9 @@ Module modINI関係
     ''' The INI file is named after the product and sits beside the executable.
     ''' </summary>
     Public ReadOnly INI_Name As String = Application.ProductName & ".ini"
-    Public ReadOnly vbCrLf_str As String = Convert.ToChar(13) & Convert.ToChar(10)
+    Public ReadOnly vbCrLf_str As String = vbCrLf
     '
-    ' 上書き処理フラグ (if Output_Overwrite_Save_Flg)
+    ' 上書き処理フラグ
     Public Output_Overwrite_Save_Flg As Byte
     '
     Public Sub PutIni(ByVal ApName As String, _
@@ -55,8 +55,8 @@ Module modINI関係
             GetPrivateProfileString(ApName, KeyName, Defaults, s, s.Length, Filename)
             ' "> 0" means a value stored as empty, or a result with no NUL, returns Defaults
             ' instead of "".
-            If s.IndexOf(Convert.ToChar(0)) > 0 Then
-                Return s.Substring(0, s.IndexOf(Convert.ToChar(0)))
+            If s.IndexOf(ControlChars.NullChar) > 0 Then
+                Return s.Substring(0, s.IndexOf(ControlChars.NullChar))
             End If
         Catch ex As Exception
         End Try
