@@ -19,7 +19,6 @@ Module modSendTo関係
                 Case 2
                     GoTo Delete
             End Select
-            If direct_make_delete_Flg = 2 Then GoTo Delete
             If File.Exists(sendto_Path_buf) Then GoTo Make
 Btn_Enable:
             .Button9.Text = "「送る」に、このソフトのショートカットを作成する。"
